@@ -838,7 +838,7 @@ Public Class class_Encoder
             ' index is left unchanged.
             If _wmeVideoSource IsNot Nothing Then
                 _wmePostViewCollection = _wmeVideoSource.PostviewCollection
-                lngPostviewStream = _wmePostViewCollection.Add(_wmePostView)
+                _lngPostviewStream = _wmePostViewCollection.Add(_wmePostView)
             End If
         Catch ex As Exception
             subSupport_LogDebugInfo("[ERROR] " & strActionString & ": " & ex.Message, True)
@@ -1168,7 +1168,7 @@ Public Class class_Encoder
     End Function
 
     'WME EVENTS
-    Private Sub EncoderStateChange(ByVal _wmeEncoderState As WMEncoderLib.WMENC_ENCODER_STATE)
+    Private Sub EncoderStateChange(ByVal _wmeEncoderState As WMEncoderLib.WMENC_ENCODER_STATE) Handles _wmeEncoder.OnStateChange
         Dim strActionString As String
         strActionString = "class_Encoder/EncoderStateChange"
         subSupport_LogDebugInfo("[INFO] " & strActionString & ": Event Raised: " & _

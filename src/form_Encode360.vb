@@ -58,7 +58,7 @@ Partial Public Class form_Encode360
 
     End Sub
 
-    Private Sub button_RemoveFiles_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles button_RemoveFiles.Click
+    Private Sub button_RemoveFiles_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles button_RemoveFiles.Click, contextStripMenuItem_ListView_RemoveSelected.Click
 
         'Declare and Initialise Variables & Objects
         Dim strCurrentMethod As String = "Button Events/button_RemoveFiles_Click"
@@ -485,7 +485,7 @@ Partial Public Class form_Encode360
         '------------------------------------------------------------------------------
 
         Select Case objEncoder.Status
-            Case Not WMEncoderLib.WMENC_ENCODER_STATE.WMENC_ENCODER_STOPPED
+            Case Is <> WMEncoderLib.WMENC_ENCODER_STATE.WMENC_ENCODER_STOPPED
                 Select Case MsgBox("Encoding is currently in progress. Are you sure you want to Exit?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "Encode360")
                     Case MsgBoxResult.Ok
                         'Yes selected, kill off the thread and terminate
@@ -2216,6 +2216,8 @@ Partial Public Class form_Encode360
             'during the first pass.  For this case, this subroutine indicates pre-processing, then encoding 
             'within the status label.
 
+            'In two pass encoding, status becomes available once pre-processing ends, so check it each tick.
+            boolStatusAvailable = objEncoder.StatusAvailable
             If boolStatusAvailable = True Then
 
                 progressBar.Visible = True
