@@ -388,8 +388,13 @@ Partial Public Class form_Encode360
         'Forcefully non-minimize the form, change to normal mode, and bring to front.
         '------------------------------------------------------------------------------
 
-        Me.Show()
+        'Restore before showing: under Mono a hidden form reads as minimized until the window
+        'manager has restored it, and showing it so would hide it to the tray again.
         Me.WindowState = FormWindowState.Normal
+        While Me.WindowState = FormWindowState.Minimized
+            Application.DoEvents()
+        End While
+        Me.Show()
         Me.BringToFront()
         ' The icon is hidden again because it is shown only while the window sits in the tray.
         notifyIcon.Visible = False

@@ -309,8 +309,8 @@ Namespace WMEncoderLib
         ''' <summary>1 runs an analysis pass before the encoding pass.</summary>
         Public Property PreProcessPass As Integer
 
-        Public Sub SetInput(ByVal input As String, ByVal scheme As String, ByVal initData As String)
-            Input = input
+        Public Sub SetInput(ByVal url As String, ByVal scheme As String, ByVal initData As String)
+            Input = url
         End Sub
     End Class
 
