@@ -378,7 +378,10 @@ Namespace WMEncoderLib
     Public Class WMEncoder
         Public Event OnStateChange(ByVal state As WMENC_ENCODER_STATE)
 
-        ''' <summary>Events are raised on the thread that created the encoder, as COM's apartment did.</summary>
+        ''' <summary>
+        ''' Events are raised on the thread that created the encoder, and the encoder waits for each
+        ''' handler to return, as COM's apartment did.
+        ''' </summary>
         Private ReadOnly _context As SynchronizationContext = SynchronizationContext.Current
         Private ReadOnly _lock As New Object
         Private _state As WMENC_ENCODER_STATE = WMENC_ENCODER_STATE.WMENC_ENCODER_STOPPED
@@ -554,7 +557,7 @@ Namespace WMEncoderLib
             If _context Is Nothing Then
                 RaiseEvent OnStateChange(state)
             Else
-                _context.Post(Sub(s) RaiseEvent OnStateChange(state), Nothing)
+                _context.Send(Sub(s) RaiseEvent OnStateChange(state), Nothing)
             End If
         End Sub
 

@@ -46,8 +46,11 @@ Friend Module Ui
         Dim form As form_Encode360 = Forms.form_Encode360
         Global.Encode360.My.Settings.Reset()
         If Not form.Visible Then
-            form.Show()
+            Dim shown As Boolean = False
+            AddHandler form.Shown, Sub() shown = True
             AddHandler form.label_Status.TextChanged, Sub() Record(Statuses, form.label_Status.Text)
+            form.Show()
+            Pump(Function() shown)
         End If
         subSupport_LoadFormDefaults()
         form.listView.Items.Clear()
