@@ -28,7 +28,7 @@ Public Class EncodeTests
 
     Private Shared Sub PressStop(ByVal batch As IAsyncResult)
         Ui.Run(Sub() Ui.Forms.form_Encode360.button_Start.PerformClick())
-        batch.AsyncWaitHandle.WaitOne()
+        Assert.True(batch.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(3)))
     End Sub
 
     <Fact>

@@ -21,14 +21,19 @@ Friend Module Ui
     Friend Answer As DialogResult = DialogResult.Cancel
     Private _invoker As Control
 
+    ''' <summary>Runs the work on the UI thread; a job that hangs fails after three minutes.</summary>
     Friend Function Run(Of T)(ByVal work As Func(Of T)) As T
         Start()
-        Return CType(_invoker.Invoke(work), T)
+        Dim result As IAsyncResult = _invoker.BeginInvoke(work)
+        If Not result.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("The UI thread did not finish the work")
+        Return CType(_invoker.EndInvoke(result), T)
     End Function
 
     Friend Sub Run(ByVal work As Action)
-        Start()
-        _invoker.Invoke(work)
+        Run(Function()
+                work()
+                Return True
+            End Function)
     End Sub
 
     Friend Function RunLater(ByVal work As Action) As IAsyncResult
