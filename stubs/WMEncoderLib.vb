@@ -520,7 +520,7 @@ Namespace WMEncoderLib
                     filters.Add(String.Format("crop=iw-{0}-{1}:ih-{2}-{3}:{0}:{2}", video.CroppingLeftMargin, video.CroppingRightMargin, video.CroppingTopMargin, video.CroppingBottomMargin))
                 End If
                 filters.Add("scale=" & (audience.VideoWidth(0) And Not 1) & ":" & (audience.VideoHeight(0) And Not 1))
-                args &= " -map " & inputs.IndexOf(source.Input) & ":v:0 -c:v " & VideoEncoder(audience.VideoCodec(0)) & " -r " & fps & "/1000"
+                args &= " -map " & inputs.IndexOf(source.Input) & ":v:0 -c:v " & VideoEncoder(audience.VideoCodec(0)) & " -fps_mode cfr -r " & fps & "/1000"
                 If audience.VideoKeyFrameDistance(0) > 0 Then args &= " -g " & Math.Max(1L, audience.VideoKeyFrameDistance(0) * fps \ 1000000)
                 Dim bitrate As Integer = audience.VideoBitrate(0)
                 Select Case profile.VBRMode(WMENC_SOURCE_TYPE.WMENC_VIDEO, 0)

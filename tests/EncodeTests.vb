@@ -60,6 +60,7 @@ Public Class EncodeTests
         Assert.True(statuses.FindIndex(Function(s) s.StartsWith("Pre-processing (No-Preview)")) < secondPass)
         Assert.True(statuses.FindIndex(secondPass, Function(s) System.Text.RegularExpressions.Regex.IsMatch(s, "^Encoding\.\.\. [0-9]+% complete")) > secondPass)
         Assert.Equal("wmav2|2 wmv2|640|360 asf", Media.Probe(Path.ChangeExtension(clip, ".WMV")))
+        Assert.InRange(CDbl(Media.Tool("ffprobe", "-v error -show_entries format=duration -of csv=p=0 """ & Path.ChangeExtension(clip, ".WMV") & """")), 89, 91)
     End Sub
 
     <Fact>

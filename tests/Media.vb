@@ -22,7 +22,7 @@ Friend Module Media
     ''' <summary>1280x720, 90 s: long enough that each pass of an encode lasts some seconds.</summary>
     Friend ReadOnly Property LongClip As String
         Get
-            Return Make("long.mp4", "-f lavfi -i testsrc2=d=90:s=1280x720:r=25 -f lavfi -i sine=d=90 -ac 2 -c:v mpeg4 -q:v 20 -c:a aac")
+            Return Make("long.mp4", "-f lavfi -i testsrc2=d=90:s=1280x720:r=30000/1001 -f lavfi -i sine=d=90 -ac 2 -c:v mpeg4 -q:v 20 -c:a aac")
         End Get
     End Property
 
