@@ -423,7 +423,7 @@ Namespace WMEncoderLib
                 Dim video As IWMEncVideoSource2 = TryCast(source, IWMEncVideoSource2)
                 If video IsNot Nothing Then
                     Dim seconds As Double
-                    Double.TryParse(RunTool("ffprobe", "-v error -show_entries format=duration -of csv=p=0 " & Quote(source.Input)), NumberStyles.Float, CultureInfo.InvariantCulture, seconds)
+                    Double.TryParse(RunTool("ffprobe", "-v error -show_entries format=duration -of csv=p=0 " & WindowsPath(source.Input)), NumberStyles.Float, CultureInfo.InvariantCulture, seconds)
                     video.Duration = CLng(seconds * 1000)
                 End If
             Next
