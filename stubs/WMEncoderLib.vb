@@ -9,7 +9,6 @@
 ' by one pixel. Quality-based VBR maps quality 0-100 to ffmpeg's -q:v 31-1 for video, and for audio,
 ' which wmav2 encodes at a bitrate only, to 32 kbps plus 1.6 kbps a quality point.
 Imports System.Globalization
-Imports System.IO
 Imports System.Threading
 
 Namespace WMEncoderLib
