@@ -476,13 +476,10 @@ Namespace WMEncoderLib
 
         ''' <summary>Runs one ffmpeg pass, keeping FileDuration at the length it has encoded.</summary>
         Private Function RunPass(ByVal arguments As String) As Integer
-            Dim info As New ProcessStartInfo("ffmpeg", arguments)
-            info.UseShellExecute = False
-            info.RedirectStandardOutput = True
             Statistics.FileArchiveStats.FileDuration = 0
             SyncLock _lock
                 If _stopRequested Then Return 0
-                _process = Process.Start(info)
+                _process = StartTool("ffmpeg", arguments)
             End SyncLock
             Dim line As String = _process.StandardOutput.ReadLine()
             While line IsNot Nothing
@@ -560,11 +557,16 @@ Namespace WMEncoderLib
             End If
         End Sub
 
-        Private Shared Function RunTool(ByVal tool As String, ByVal arguments As String) As String
+        ''' <summary>Starts ffmpeg or ffprobe with its standard output to read.</summary>
+        Private Shared Function StartTool(ByVal tool As String, ByVal arguments As String) As Process
             Dim info As New ProcessStartInfo(tool, arguments)
             info.UseShellExecute = False
             info.RedirectStandardOutput = True
-            Using run As Process = Process.Start(info)
+            Return Process.Start(info)
+        End Function
+
+        Private Shared Function RunTool(ByVal tool As String, ByVal arguments As String) As String
+            Using run As Process = StartTool(tool, arguments)
                 Dim output As String = run.StandardOutput.ReadToEnd()
                 run.WaitForExit()
                 Return output.Trim()

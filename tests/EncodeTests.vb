@@ -10,7 +10,7 @@ Public Class EncodeTests
                           Dim form As form_Encode360 = Ui.MainForm()
                           If setup IsNot Nothing Then setup(form, Ui.Forms.form_Advanced)
                           For Each file As String In files
-                              Ui.CallPrivate(form, "subSupport_ListView_AddFiles", New Object() {New String() {file}})
+                              Ui.Queue(form, file)
                           Next
                           form.button_Start.PerformClick()
                           Return form.listView.Items.Count
@@ -20,7 +20,7 @@ Public Class EncodeTests
     ''' <summary>Starts a batch of the long clip and returns once it is encoding; Stop ends it.</summary>
     Private Shared Function StartLongEncode() As IAsyncResult
         Dim clip As String = Media.CopyOf(Media.LongClip)
-        Ui.Run(Sub() Ui.CallPrivate(Ui.MainForm(), "subSupport_ListView_AddFiles", New Object() {New String() {clip}}))
+        Ui.Run(Sub() Ui.Queue(Ui.MainForm(), clip))
         Dim batch As IAsyncResult = Ui.RunLater(Sub() Ui.Forms.form_Encode360.button_Start.PerformClick())
         Ui.WaitForStatus(Function(s) s.StartsWith("Encoder Running"))
         Return batch

@@ -119,7 +119,7 @@ Public Class MainWindowTests
     Public Sub DebugInformationShowsTheLogCopiesItAndCloses()
         Dim result As Object() = Ui.Run(Function()
                                             Dim form As form_Encode360 = Ui.MainForm()
-                                            Ui.CallPrivate(form, "subSupport_ListView_AddFiles", New Object() {New String() {"notes.txt"}})
+                                            Ui.Queue(form, "notes.txt")
                                             Ui.CallPrivate(form, "linkLabel_DebugInformation_LinkClicked", Nothing, Nothing)
                                             Dim debug As form_DebugInfo = Ui.Forms.form_DebugInfo
                                             Dim visible As Boolean = debug.Visible

@@ -46,7 +46,7 @@ Public Class QueueTests
                                             Dim opening As New System.ComponentModel.CancelEventArgs()
                                             Ui.CallPrivate(form, "contextMenuStrip_ListView_Opening", form.contextMenuStrip_ListView, opening)
                                             Dim result As New List(Of String()) From {New String() {CStr(opening.Cancel)}}
-                                            Ui.CallPrivate(form, "subSupport_ListView_AddFiles", New Object() {New String() {square, wide, square}})
+                                            Ui.Queue(form, square, wide, square)
                                             form.listView.Items(0).Selected = True
                                             form.contextStripMenuItem_ListView_RemoveSelected.PerformClick()
                                             result.Add(Queue(form))
@@ -69,9 +69,9 @@ Public Class QueueTests
                                              Dim labels As Func(Of String()) = Function() {advanced.label_InputVideoDuration.Text, advanced.label_InputVideoResolution.Text,
                                                                                            advanced.label_InputVideoBitrate.Text, advanced.label_InputAudioChannels.Text,
                                                                                            advanced.label_OutputVideoResolution.Text, form.label_Status.Text}
-                                             Ui.CallPrivate(form, "subSupport_ListView_AddFiles", New Object() {New String() {square}})
+                                             Ui.Queue(form, square)
                                              Dim result As New List(Of String()) From {labels()}
-                                             Ui.CallPrivate(form, "subSupport_ListView_AddFiles", New Object() {New String() {wide}})
+                                             Ui.Queue(form, wide)
                                              form.listView.Items(1).Selected = True
                                              result.Add(labels())
                                              form.listView.Items(0).Selected = True
@@ -90,7 +90,7 @@ Public Class QueueTests
         Dim sizes As String() = Ui.Run(Function()
                                            Dim form As form_Encode360 = Ui.MainForm()
                                            Dim output As Label = Ui.Forms.form_Advanced.label_OutputVideoResolution
-                                           Ui.CallPrivate(form, "subSupport_ListView_AddFiles", New Object() {New String() {square}})
+                                           Ui.Queue(form, square)
                                            form.comboBox_AutoScale.SelectedItem = "1280x720 (720p)"
                                            Dim result As New List(Of String) From {output.Text}
                                            form.comboBox_AutoScale.SelectedIndex = 0

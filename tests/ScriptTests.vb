@@ -53,7 +53,7 @@ Public Class ScriptTests
                          Sub() queued = Ui.Run(Function()
                                                    Dim form As form_Encode360 = Ui.MainForm()
                                                    Dim filter As String = CStr(Ui.CallPrivate(form, "funcSupport_BuildSupportedFormatsList"))
-                                                   Ui.CallPrivate(form, "subSupport_ListView_AddFiles", New Object() {New String() {clip}})
+                                                   Ui.Queue(form, clip)
                                                    Return New Object() {filter.Contains(";*.e360|"), form.listView.Items.Count}
                                                End Function))
         Assert.Equal(New Object() {True, 1}, queued)

@@ -46,6 +46,11 @@ Friend Module Ui
         Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
     End Function
 
+    ''' <summary>Queues files as the program's own add does, for "+", drops and the command line.</summary>
+    Friend Sub Queue(ByVal form As form_Encode360, ParamArray files As String())
+        CallPrivate(form, "subSupport_ListView_AddFiles", New Object() {files})
+    End Sub
+
     ''' <summary>The main window shown with the settings' defaults, an empty queue and an empty log.</summary>
     Friend Function MainForm() As form_Encode360
         Dim form As form_Encode360 = Forms.form_Encode360
