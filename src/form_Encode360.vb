@@ -757,15 +757,24 @@ Partial Public Class form_Encode360
 
         'Resets the video variables to allow for multiple calls to the MediaInfo Sub without appending the same string or value over and over again e.g. AVI AVI or 100 100.
         intInputAudioStreamCount = 0
-        ' Only the stream counts, format, duration and video bitrate are reset here. Codec,
-        ' resolution, frame rate, aspect ratio and all audio fields keep the previous file's
-        ' values whenever the new file does not report them.
+        ' Every field read below is reset here, so a value the new file does not report stays
+        ' empty instead of keeping the previous file's.
         intInputVideoStreamCount = 0
         intInputTextStreamCount = 0
         strInputVideoFormat = Nothing
 
         intInputVideoDuration = 0
         intInputVideoBitrate = 0
+        strInputVideoCodec = Nothing
+        intInputVideoHeight = 0
+        intInputVideoWidth = 0
+        dblInputVideoFrameRate = 0
+        dblInputVideoAspectRatio = 0
+        strInputAudioCodec = Nothing
+        intInputAudioBitrate = 0
+        intInputAudioChannels = 0
+        lngInputAudioSamplingRate = 0
+        intInputAudioResolution = 0
 
         'MediaInfo.Getinfo commands don't work after closure of the file
         Try

@@ -40,6 +40,8 @@ Public Class MediaInfo
     <DllImport(Library)> Private Shared Function MediaInfoA_Get(ByVal handle As IntPtr, ByVal streamKind As Integer, ByVal streamNumber As UIntPtr,
                                                                 ByVal parameter As Byte(), ByVal kindOfInfo As Integer, ByVal kindOfSearch As Integer) As IntPtr
     End Function
+    <DllImport(Library)> Private Shared Function MediaInfoA_Option(ByVal handle As IntPtr, ByVal [option] As Byte(), ByVal value As Byte()) As IntPtr
+    End Function
     <DllImport(Library)> Private Shared Sub MediaInfoA_Close(ByVal handle As IntPtr)
     End Sub
     <DllImport(Library)> Private Shared Sub MediaInfoA_Delete(ByVal handle As IntPtr)
@@ -47,6 +49,8 @@ Public Class MediaInfo
 
     Public Sub New()
         _handle = MediaInfoA_New()
+        ' Answer the parameter names of the library's older versions, such as "Codec", as the program asks for them.
+        MediaInfoA_Option(_handle, Utf8("Legacy"), Utf8("1"))
     End Sub
 
     Protected Overrides Sub Finalize()

@@ -68,7 +68,8 @@ Public Class QueueTests
                                              Dim advanced As form_Advanced = Ui.Forms.form_Advanced
                                              Dim labels As Func(Of String()) = Function() {advanced.label_InputVideoDuration.Text, advanced.label_InputVideoResolution.Text,
                                                                                            advanced.label_InputVideoBitrate.Text, advanced.label_InputAudioChannels.Text,
-                                                                                           advanced.label_OutputVideoResolution.Text, form.label_Status.Text}
+                                                                                           advanced.label_OutputVideoResolution.Text, form.label_Status.Text,
+                                                                                           advanced.label_InputVideoCodec.Text, advanced.label_InputAudioCodec.Text, advanced.label_InputAudioBitrate.Text}
                                              Ui.Queue(form, square)
                                              Dim result As New List(Of String()) From {labels()}
                                              Ui.Queue(form, wide)
@@ -78,9 +79,9 @@ Public Class QueueTests
                                              result.Add(labels())
                                              Return result.ToArray()
                                          End Function)
-        Assert.Equal({"4s", "320x240", "2", "640x480", ""}, shown(0).Where(Function(s, i) i <> 2))
-        Assert.Matches("^[1-9][0-9]+$", shown(0)(2))
-        Assert.Equal({"3s", "853x480 (NonSquare)", "2", "640x360", "Selected: wide.mkv"}, shown(1).Where(Function(s, i) i <> 2))
+        Assert.Equal({"4s", "320x240", "2", "640x480", "", "MPEG-4V", "AAC LC"}, shown(0).Where(Function(s, i) i <> 2 AndAlso i <> 8))
+        Assert.All({shown(0)(2), shown(0)(8)}, Sub(bitrate) Assert.Matches("^[1-9][0-9]+$", bitrate))
+        Assert.Equal({"3s", "853x480 (NonSquare)", "2", "640x360", "Selected: wide.mkv", "V_MPEG4/ISO/ASP", "AAC LC", "N/A"}, shown(1).Where(Function(s, i) i <> 2))
         Assert.Equal({"", "", "", "Selected 2 items"}, shown(2).Where(Function(s, i) i = 0 OrElse i = 1 OrElse i = 2 OrElse i = 5))
     End Sub
 
