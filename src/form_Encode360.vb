@@ -1853,6 +1853,7 @@ Partial Public Class form_Encode360
             Catch ex As Exception
                 subSupport_LogDebugInfo("[ERROR] " & strCurrentMethod & ": " & ex.Message, True)
                 subSupport_UpdateStatus("Encoding Failed")
+                subEncode_RegistryCleanup()
                 subSupport_EnableDisableFormControls(True)
                 objEncoder.Dispose()
                 Exit Sub

@@ -7,7 +7,9 @@
 ' wmav1; PCM to pcm_s16le. wmav1 and wmav2 take one or two channels at up to 48 kHz, so the audio
 ' formats listed are those. The wmv encoders take even sizes only, so an odd width or height is cut
 ' by one pixel. Quality-based VBR maps quality 0-100 to ffmpeg's -q:v 31-1 for video, and for audio,
-' which wmav2 encodes at a bitrate only, to 32 kbps plus 1.6 kbps a quality point.
+' which wmav2 encodes at a bitrate only, to 32 kbps plus 1.6 kbps a quality point. ffmpeg takes a
+' buffer window only with a peak rate, so bitrate-based VBR, which has none, gets its average alone.
+' PrepareToEncode fails, as the encoder does, when ffmpeg has no decoder for a source's stream.
 Imports System.Globalization
 Imports System.Threading
 
@@ -420,6 +422,11 @@ Namespace WMEncoderLib
             For Each source As IWMEncSource In group.Sources
                 If Not IO.File.Exists(source.Input) Then Throw New FileNotFoundException("The source cannot be read: " & source.Input)
                 Dim video As IWMEncVideoSource2 = TryCast(source, IWMEncVideoSource2)
+                Dim kind As String = If(video Is Nothing, "a", "v")
+                Using decode As Process = StartTool("ffmpeg", "-v error -nostdin -i " & WindowsPath(source.Input) & " -map 0:" & kind & ":0 -frames:" & kind & " 1 -f null -")
+                    decode.WaitForExit()
+                    If decode.ExitCode <> 0 Then Throw New InvalidOperationException("No decoder can open the source's " & If(video Is Nothing, "audio", "video") & " stream: " & source.Input)
+                End Using
                 If video IsNot Nothing Then
                     Dim seconds As Double
                     Double.TryParse(RunTool("ffprobe", "-v error -show_entries format=duration -of csv=p=0 " & WindowsPath(source.Input)), NumberStyles.Float, CultureInfo.InvariantCulture, seconds)
@@ -521,8 +528,8 @@ Namespace WMEncoderLib
                 Dim bitrate As Integer = audience.VideoBitrate(0)
                 Select Case profile.VBRMode(WMENC_SOURCE_TYPE.WMENC_VIDEO, 0)
                     Case WMENC_PROFILE_VBR_MODE.WMENC_PVM_NONE, WMENC_PROFILE_VBR_MODE.WMENC_PVM_BITRATE_BASED
-                        args &= " -b:v " & bitrate & " -bufsize " & CLng(bitrate) * audience.VideoBufferSize(0) \ 1000
-                        If profile.VBRMode(WMENC_SOURCE_TYPE.WMENC_VIDEO, 0) = WMENC_PROFILE_VBR_MODE.WMENC_PVM_NONE Then args &= " -maxrate " & bitrate
+                        args &= " -b:v " & bitrate
+                        If profile.VBRMode(WMENC_SOURCE_TYPE.WMENC_VIDEO, 0) = WMENC_PROFILE_VBR_MODE.WMENC_PVM_NONE Then args &= " -maxrate " & bitrate & " -bufsize " & CLng(bitrate) * audience.VideoBufferSize(0) \ 1000
                         If audience.VideoImageSharpness(0) > 0 Then filters.Add("unsharp=5:5:" & (audience.VideoImageSharpness(0) / 10).ToString(CultureInfo.InvariantCulture))
                     Case WMENC_PROFILE_VBR_MODE.WMENC_PVM_PEAK
                         Dim peak As Integer = audience.VideoPeakBitrate(0)

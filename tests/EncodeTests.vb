@@ -63,12 +63,30 @@ Public Class EncodeTests
         Assert.InRange(CDbl(Media.Tool("ffprobe", "-v error -show_entries format=duration -of csv=p=0 """ & Path.ChangeExtension(clip, ".WMV") & """")), 89, 91)
     End Sub
 
-    <Fact>
-    Public Sub QualityModeEncodes()
+    <Theory>
+    <InlineData(2, "WMENC_PVM_BITRATE_BASED")>
+    <InlineData(4, "WMENC_PVM_UNCONSTRAINED")>
+    Public Sub VbrModesEncode(ByVal mode As Integer, ByVal profileMode As String)
         Dim clip As String = Media.CopyOf(Media.Square)
-        Assert.Equal(0, Encode({clip}, Sub(form, advanced) advanced.comboBox_VideoMode.SelectedIndex = 4))
+        Assert.Equal(0, Encode({clip}, Sub(form, advanced) advanced.comboBox_VideoMode.SelectedIndex = mode))
         Assert.Equal("wmav2|2 wmv2|640|480 asf", Media.Probe(Path.ChangeExtension(clip, ".WMV")))
-        Assert.Contains("Video BitRate Mode: WMENC_PVM_UNCONSTRAINED", Ui.Log())
+        Assert.Contains("Video BitRate Mode: " & profileMode, Ui.Log())
+    End Sub
+
+    <Fact>
+    Public Sub UndecodableFileStopsTheBatchAndRestoresTheDecoderSettings()
+        Dim seeded As String()() = {New String() {"HKEY_CURRENT_USER\Software\GNU\ffdshow_audio", "mp3", "1"}, New String() {"HKEY_CURRENT_USER\Software\GNU\ffdshow\default", "isSubtitles", "1"},
+                                    New String() {"HKEY_CURRENT_USER\Software\AC3Filter\preset\Default", "mask", "7"}, New String() {Splitter, "audio.languages", "ger"}}
+        For Each value As String() In seeded
+            Registry.SetValue(value(0), value(1), If(value(2) = "ger", CObj("ger"), CObj(CInt(value(2)))))
+        Next
+        Dim bad As String = Media.CopyOf(Media.Undecodable), good As String = Media.CopyOf(Media.Square)
+        Assert.Equal(2, Encode({bad, good}))
+        Assert.StartsWith("[ERROR] class_Encoder/EncoderStart/EncoderPrepare: No decoder can open the source's video stream", Ui.Dialogs(0))
+        Assert.Equal("[ERROR] Encode Events/subEncode_ProcessFiles: An error occurred while encoding this file", Ui.Dialogs.Last())
+        Assert.Equal("Encoding Failed", Ui.Statuses.Last())
+        Assert.False(File.Exists(Path.ChangeExtension(bad, ".WMV")) OrElse File.Exists(Path.ChangeExtension(good, ".WMV")))
+        Assert.Equal(seeded.Select(Function(v) v(2)), seeded.Select(Function(v) CStr(Registry.GetValue(v(0), v(1), Nothing))))
     End Sub
 
     <Fact>

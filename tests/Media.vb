@@ -19,6 +19,13 @@ Friend Module Media
         End Get
     End Property
 
+    ''' <summary>An .avi whose video FourCC, ZZZZ, no decoder knows; its audio decodes.</summary>
+    Friend ReadOnly Property Undecodable As String
+        Get
+            Return Make("undecodable.avi", "-f lavfi -i testsrc=d=2:s=320x240:r=25 -f lavfi -i sine=d=2 -ac 2 -c:v mpeg4 -vtag ZZZZ -strict unofficial -c:a aac")
+        End Get
+    End Property
+
     ''' <summary>1280x720, 90 s: long enough that each pass of an encode lasts some seconds.</summary>
     Friend ReadOnly Property LongClip As String
         Get
