@@ -475,6 +475,11 @@ Partial Public Class form_Encode360
         'Force quit application process. Yes, I am paranoid.
         '------------------------------------------------------------------------------
 
+        'Under Mono, what is left to the finalizers at exit is laid out or hidden with the display and
+        'GDI+ already gone, and ends the process with an exception. Take the icon out of the tray and
+        'dispose the form, and with it the forms it owns, while both are there.
+        notifyIcon.Visible = False
+        Me.Dispose()
         Environment.Exit(0)
 
     End Sub
@@ -557,6 +562,8 @@ Partial Public Class form_Encode360
         ' Keeps X but puts the top edge 20 px below the top of the primary screen's working area,
         ' so the title bar stays reachable on small screens.
         pntNewFormLocation.Y = My.Computer.Screen.WorkingArea.Y + 20
+        'Mono centres the form after Load unless its position is manual.
+        Me.StartPosition = FormStartPosition.Manual
         Me.Location = pntNewFormLocation
 
         'Code goes here to perform sub routine to determine platform details.

@@ -33,6 +33,7 @@ Public Class MainWindowTests
                                                                 advanced.comboBox_PreferredLanguage.SelectedIndex, advanced.checkBox_Subtitles.Checked}
                                        End Function)
         Assert.Equal(New Object() {"Encode360", "2.03", 9, 1, 2, 3, True, 1234D, 6, True}, shown)
+        Assert.Equal(Screen.PrimaryScreen.WorkingArea.Y + 20, Ui.FirstTop)
         Assert.Empty(Ui.Dialogs)
     End Sub
 

@@ -19,6 +19,8 @@ Friend Module Ui
         End Get
     End Property
     Friend Answer As DialogResult = DialogResult.Cancel
+    ''' <summary>The main window's top when MainForm first showed it, where the program's start put it.</summary>
+    Friend FirstTop As Integer?
     Private _invoker As Control
 
     ''' <summary>Runs the work on the UI thread; a job that hangs fails after three minutes.</summary>
@@ -61,6 +63,7 @@ Friend Module Ui
             AddHandler form.label_Status.TextChanged, Sub() Record(Statuses, form.label_Status.Text)
             form.Show()
             Pump(Function() shown)
+            If Not FirstTop.HasValue Then FirstTop = form.Top
         End If
         subSupport_LoadFormDefaults()
         form.listView.Items.Clear()
