@@ -75,10 +75,10 @@ Public Class EncodeTests
 
     <Fact>
     Public Sub UndecodableFileStopsTheBatchAndRestoresTheDecoderSettings()
-        Dim seeded As String()() = {New String() {"HKEY_CURRENT_USER\Software\GNU\ffdshow_audio", "mp3", "1"}, New String() {"HKEY_CURRENT_USER\Software\GNU\ffdshow\default", "isSubtitles", "1"},
-                                    New String() {"HKEY_CURRENT_USER\Software\AC3Filter\preset\Default", "mask", "7"}, New String() {Splitter, "audio.languages", "ger"}}
-        For Each value As String() In seeded
-            Registry.SetValue(value(0), value(1), If(value(2) = "ger", CObj("ger"), CObj(CInt(value(2)))))
+        Dim seeded As Object()() = {New Object() {"HKEY_CURRENT_USER\Software\GNU\ffdshow_audio", "mp3", 1}, New Object() {"HKEY_CURRENT_USER\Software\GNU\ffdshow\default", "isSubtitles", 1},
+                                    New Object() {"HKEY_CURRENT_USER\Software\AC3Filter\preset\Default", "mask", 7}, New Object() {Splitter, "audio.languages", "ger"}}
+        For Each value As Object() In seeded
+            Registry.SetValue(CStr(value(0)), CStr(value(1)), value(2))
         Next
         Dim bad As String = Media.CopyOf(Media.Undecodable), good As String = Media.CopyOf(Media.Square)
         Assert.Equal(2, Encode({bad, good}))
@@ -86,7 +86,7 @@ Public Class EncodeTests
         Assert.Equal("[ERROR] Encode Events/subEncode_ProcessFiles: An error occurred while encoding this file", Ui.Dialogs.Last())
         Assert.Equal("Encoding Failed", Ui.Statuses.Last())
         Assert.False(File.Exists(Path.ChangeExtension(bad, ".WMV")) OrElse File.Exists(Path.ChangeExtension(good, ".WMV")))
-        Assert.Equal(seeded.Select(Function(v) v(2)), seeded.Select(Function(v) CStr(Registry.GetValue(v(0), v(1), Nothing))))
+        Assert.Equal(seeded.Select(Function(v) CStr(v(2))), seeded.Select(Function(v) CStr(Registry.GetValue(CStr(v(0)), CStr(v(1)), Nothing))))
     End Sub
 
     <Fact>
