@@ -581,13 +581,12 @@ Public Class class_Encoder
                 'SET VIDEO BITRATE MODE
                 _wmeProfile.VBRMode(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_VIDEO, 0) = _wmeProfileVideoBitRateMode
             Else
-                ' Zero streams on both sides lands in the handler below, which hands back the
-                ' cleared profile rather than Nothing.
+                ' Zero streams on both sides lands in the handler below, which returns Nothing.
                 Throw New Exception("No Audio or Video stream detected")
             End If
         Catch ex As Exception
             subSupport_LogDebugInfo("[ERROR] " & strAction & ": " & ex.Message, True)
-            BuildProfile = _wmeProfile
+            BuildProfile = Nothing
             Exit Function
         End Try
 
@@ -617,8 +616,7 @@ Public Class class_Encoder
 
                 _wmeAudience.VideoCodec(0) = _intVideoCodecIndex
                 _wmeAudience.Property(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_VIDEO, 0, "DeviceConformanceTarget") = ""
-                ' The keyframe distance is taken from application settings here.
-                _wmeAudience.VideoKeyFrameDistance(0) = CDec(My.Settings.VideoKeyFrameDistance)
+                _wmeAudience.VideoKeyFrameDistance(0) = CDec(_intProfileVideoKeyframeDistance)
                 _wmeAudience.VideoWidth(0) = _intProfileVideoWidth
                 _wmeAudience.VideoHeight(0) = _intProfileVideoHeight
                 _wmeAudience.VideoFPS(0) = _intProfileVideoFrameRate
@@ -744,6 +742,8 @@ Public Class class_Encoder
             _wmeProfile.Validate()
         Catch ex As Exception
             subSupport_LogDebugInfo("[ERROR] " & strAction & ": " & ex.Message, True)
+            BuildProfile = Nothing
+            Exit Function
         End Try
         Return _wmeProfile
     End Function
@@ -923,9 +923,10 @@ Public Class class_Encoder
             ' This blocks the calling thread for one second while the analyser samples the source.
             System.Threading.Thread.Sleep(1000) '' Analyse for 1 Second
             _wmeOptimisationType = CType(_wmeContentAnalyser.Property(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_VIDEO, 0, "Optimization"), WMEncoderLib.WMENC_VIDEO_OPTIMIZATION)
+            ' Stopped before the video source is used, which audio-only content lacks.
+            _wmeContentAnalyser.Stop()
             _wmeVideoSource.Optimization = _wmeOptimisationType
             subSupport_LogDebugInfo("[INFO] " & strActionString & ": Best Optimisation: " & _wmeOptimisationType.ToString, False)
-            _wmeContentAnalyser.Stop()
         Catch ex As Exception
             subSupport_LogDebugInfo("[ERROR] " & strActionString & ": " & ex.Message, False)
         End Try
@@ -979,7 +980,8 @@ Public Class class_Encoder
                             Case WMEncoderLib.WMENC_PROFILE_VBR_MODE.WMENC_PVM_BITRATE_BASED
                                 _wmeVideoSource.PreProcessPass = 1
                         End Select
-                        _intPassNumber = 1
+                        ' Pass 1 is the pre-processing pass, so there is none when neither source has one.
+                        _intPassNumber = _wmeAudioSource.PreProcessPass Or _wmeVideoSource.PreProcessPass
                     End If
                 Case Else
                     Throw New Exception("Unsupported Profile Type")

@@ -80,9 +80,11 @@ Public Class form_Advanced
             Else
                 checkBox_ForceQualVBRAudio.Enabled = True
                 ' Re-enabling the radio buttons raises their EnabledChanged handlers, which
-                ' re-apply the state of whichever one is checked.
+                ' re-apply the state of whichever one is checked. The quality audio combo follows
+                ' the forced quality audio box.
                 radioButton_BitRateAuto.Enabled = True
                 radioButton_BitRateCustom.Enabled = True
+                comboBox_QualityBasedVBRAudioQuality.Enabled = checkBox_ForceQualVBRAudio.Checked
             End If
         End If
     End Sub
@@ -91,8 +93,9 @@ Public Class form_Advanced
         Dim currentProcedure As String = "Form Events/form_Advanced_FormClosing"
         subSupport_LogDebugInfo("[INFO] " & currentProcedure & ": Event Raised", False)
         ' Cancelling the close and hiding keeps this one form instance alive, so its control
-        ' values survive until it is shown again.
-        e.Cancel = True
+        ' values survive until it is shown again. Only a user's close is cancelled, so an
+        ' application exit or a system shutdown goes ahead.
+        e.Cancel = (e.CloseReason = CloseReason.UserClosing)
         Me.Hide()
     End Sub
 
@@ -116,7 +119,8 @@ Public Class form_Advanced
         subSupport_LogDebugInfo("[INFO] " & currentProcedure & ": Event Raised", False)
         If radioButton_BitRateCustom.Enabled = True And radioButton_BitRateCustom.Checked = True Then
             numericUpDown_VideoBitrate.Enabled = True
-            comboBox_AudioBitrate.Enabled = True
+            ' Forced quality audio leaves the fixed audio bitrate off.
+            comboBox_AudioBitrate.Enabled = Not checkBox_ForceQualVBRAudio.Checked
             'The below tasks are only checked in the case of custom bitrate selection
             'Individually change setting when Mode is enabled (Usually when local settings are to be saved to file)
             'Max Video Bitrate is only enabled in peak-based VBR
@@ -135,7 +139,8 @@ Public Class form_Advanced
             comboBox_AudioBitrate.Enabled = False
         Else
             comboBox_QualityBasedVBRAudioQuality.Enabled = False
-            comboBox_AudioBitrate.Enabled = True
+            ' The fixed audio bitrate is set only by hand: custom bitrate, in a mode that offers it.
+            comboBox_AudioBitrate.Enabled = radioButton_BitRateCustom.Enabled And radioButton_BitRateCustom.Checked
         End If
     End Sub
 End Class

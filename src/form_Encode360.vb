@@ -784,10 +784,11 @@ Partial Public Class form_Encode360
         intInputAudioResolution = 0
 
         'MediaInfo.Getinfo commands don't work after closure of the file
+        Dim objMediaInfo As MediaInfo = Nothing
         Try
             ' Reset before analysis so a previous file's non-square state does not carry over.
             boolNonSquarePixelMode = False
-            Dim objMediaInfo As New MediaInfo
+            objMediaInfo = New MediaInfo
             objMediaInfo.Open([file])
 
             'Set counter variables which stores how many elements we have of each of these options to see if there is more than one of either.
@@ -938,12 +939,12 @@ Partial Public Class form_Encode360
                 subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Audio Sampling Rate: " & lngInputAudioSamplingRate, False)
                 subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Audio Resolution: " & intInputAudioResolution, False)
             End If
-
-            'Close the file from the call, so it no longer locks the file.
-            objMediaInfo.Close()
         Catch ex As Exception
             subSupport_LogDebugInfo("[ERROR] " & strCurrentMethod & ": " & ex.Message, True)
             Exit Sub
+        Finally
+            'Close the file from the call, so it no longer locks the file, on every way out.
+            If objMediaInfo IsNot Nothing Then objMediaInfo.Close()
         End Try
 
         'Calculate strings for video file duration, actual resolution vs non-square Resolution, 
@@ -1644,6 +1645,8 @@ Partial Public Class form_Encode360
                 ' this file whatever was selected before.
                 strInputFileName = currentItemInList.Text
                 subMediaInfo_DetermineFileProperties(strInputFileName)
+                ' The analysis re-enables Start only when it completes; otherwise this file stops the batch.
+                If Not button_Start.Enabled Then Throw New System.Exception("Unable to analyse " & strInputFileName)
 
                 '------------------------------------------------------------------------------
                 'Call the pre-processing script.
@@ -1663,9 +1666,9 @@ Partial Public Class form_Encode360
                     ' the source: "C:\Videos\clip.wmv" becomes "C:\Videos\clip-1.WMV". A name in
                     ' strOutputFileNameOverride wins over both rules.
                     If My.Computer.FileSystem.GetFileInfo(strInputFileName).Extension.ToUpper.Contains("WMV") Then
-                        strOutputFileName = My.Computer.FileSystem.GetFileInfo(strInputFileName).FullName.Replace(My.Computer.FileSystem.GetFileInfo(strInputFileName).Extension, Nothing) & "-1.WMV"
+                        strOutputFileName = IO.Path.ChangeExtension(My.Computer.FileSystem.GetFileInfo(strInputFileName).FullName, Nothing) & "-1.WMV"
                     Else
-                        strOutputFileName = My.Computer.FileSystem.GetFileInfo(strInputFileName).FullName.Replace(My.Computer.FileSystem.GetFileInfo(strInputFileName).Extension, Nothing) & ".WMV"
+                        strOutputFileName = IO.Path.ChangeExtension(My.Computer.FileSystem.GetFileInfo(strInputFileName).FullName, Nothing) & ".WMV"
                     End If
                 End If
 
@@ -1677,6 +1680,8 @@ Partial Public Class form_Encode360
 
                 'Stop the encoding process due to an error.
                 subSupport_EnableDisableFormControls(True)
+                button_Start.Enabled = True
+                objEncoder.Dispose()
                 ' An exception here ends the whole batch, not just this file, and leaves the item
                 ' at the top of the queue.
                 Exit Sub
@@ -2121,10 +2126,11 @@ Partial Public Class form_Encode360
 
                 'Start the script as a Cscript.exe process. Wait for this thing to exit/crash.
                 procPrescript.Start()
+                ' The output is read to its end first, so a script that fills the pipe is not left blocked.
+                subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Results: " & vbNewLine & vbNewLine & procPrescript.StandardOutput.ReadToEnd, False)
                 ' Blocks the UI thread until the script exits, with no timeout.
                 procPrescript.WaitForExit()
 
-                subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Results: " & vbNewLine & vbNewLine & procPrescript.StandardOutput.ReadToEnd, False)
                 Select Case procPrescript.ExitCode
                     ' Exit codes 0 and 2 both count as success here, while the post script accepts
                     ' only 0.
@@ -2193,8 +2199,8 @@ Partial Public Class form_Encode360
 
                 'Start the script as a Cscript.exe process. Wait for this thing to exit/crash.
                 procPostScript.Start()
-                procPostScript.WaitForExit()
                 subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Results: " & vbNewLine & vbNewLine & procPostScript.StandardOutput.ReadToEnd, False)
+                procPostScript.WaitForExit()
                 Select Case procPostScript.ExitCode
                     Case 0
                         'Success!

@@ -17,9 +17,9 @@ Public Class form_PostView
         subSupport_LogDebugInfo("[INFO] " & strDebugSource & ": Event Raised", False)
 
         'Hide the form instead of closing it
-        e.Cancel = True
-        ' Cancelling means the form is never disposed here, so it can be shown again. The cancel
-        ' applies to every close reason, including application exit.
+        e.Cancel = (e.CloseReason = CloseReason.UserClosing)
+        ' Cancelling means the form is never disposed here, so it can be shown again. Only a user's
+        ' close is cancelled, so an application exit or a system shutdown goes ahead.
         Me.Hide()
         'Stop the preview
         objEncoder.PostViewStop()

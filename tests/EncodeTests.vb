@@ -90,6 +90,18 @@ Public Class EncodeTests
     End Sub
 
     <Fact>
+    Public Sub UnanalysableFileStopsTheBatchBeforeEncoding()
+        Dim good As String = Media.CopyOf(Media.Square), zeros As String = Path.Combine(Media.NewFolder(), "zeros.avi")
+        File.WriteAllBytes(zeros, New Byte(99999) {})
+        Assert.Equal(1, Encode({good, zeros}))
+        Assert.Equal({"[ERROR] Support/subMediaInfo_DetermineFileProperties/MediaInfo: Unable to process - No Video / Audio streams detected in this file!",
+                      "[ERROR] Encode Events/subEncode_ProcessFiles: Unable to analyse " & zeros}, Ui.Dialogs)
+        Assert.Equal("Analysis Failed", Ui.Statuses.Last())
+        Assert.True(File.Exists(Path.ChangeExtension(good, ".WMV")))
+        Assert.True(Ui.Run(Function() Ui.Forms.form_Encode360.button_Start.Enabled))
+    End Sub
+
+    <Fact>
     Public Sub OutputFolderReceivesTheOutput()
         Dim clip As String = Media.CopyOf(Media.Square)
         Dim folder As String = Media.NewFolder()
@@ -151,7 +163,9 @@ Public Class EncodeTests
         Assert.Contains("[INFO] LinkLabel Events/linkLabel_PostView_LinkClicked: Start PostView", Ui.Log())
         Assert.DoesNotContain("[ERROR]", Ui.Log())
         Assert.Equal({"Encoding is currently in progress. Are you sure you want to Exit?"}, Ui.Dialogs)
-        Ui.Run(Sub() Ui.Forms.form_PostView.Close())
+        Dim exitCall As New FormClosingEventArgs(CloseReason.ApplicationExitCall, False)
+        Ui.Run(Sub() Ui.CallPrivate(Ui.Forms.form_PostView, "form_PostView_FormClosing", Nothing, exitCall))
+        Assert.False(exitCall.Cancel)
     End Sub
 
     <Fact>

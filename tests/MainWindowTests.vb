@@ -89,6 +89,9 @@ Public Class MainWindowTests
                                                                              advanced.comboBox_VideoCodec.SelectedIndex, CInt(advanced.checkBox_Force2ChannelAudio.Checked), form.comboBox_AutoScale.SelectedIndex}}
                                             End Function)
         Assert.Equal(New Integer()() {New Integer() {1000, 11, 2000}, New Integer() {500, 11, 1500, 1, -1, 1}}, presets)
+        Dim shutdown As New FormClosingEventArgs(CloseReason.WindowsShutDown, False)
+        Ui.Run(Sub() Ui.CallPrivate(Ui.Forms.form_Advanced, "form_Advanced_FormClosing", Nothing, shutdown))
+        Assert.False(shutdown.Cancel)
     End Sub
 
     <Fact>

@@ -14,9 +14,9 @@ Public Class ScriptTests
         End Try
     End Sub
 
-    ''' <summary>A script that writes its arguments to a file and exits with the code.</summary>
+    ''' <summary>A script that writes its arguments to a file, prints more than a pipe holds and exits with the code.</summary>
     Private Shared Function Recorder(ByVal file As String, ByVal exitCode As Integer) As String
-        Return "printf '%s\n' ""$*"" > '" & file & "'" & vbLf & "exit " & exitCode & vbLf
+        Return "printf '%s\n' ""$*"" > '" & file & "'" & vbLf & "seq 1 15000" & vbLf & "exit " & exitCode & vbLf
     End Function
 
     <Fact>
@@ -33,6 +33,7 @@ Public Class ScriptTests
         Assert.Equal("[ERROR] Encode Events/subEncode_RunPreProcessingScriptlet: PreProcessing Scriptlet failed. Errorcode: 1", outcomes(0)(3))
         Assert.Equal("", outcomes(1)(3))
         Assert.Contains("[INFO] Encode Events/subEncode_RunPreProcessingScriptlet: PreProcessing Scriptlet completed successfully", Ui.Log())
+        Assert.Contains(vbLf & "15000" & vbLf, Ui.Log())
     End Sub
 
     <Fact>
