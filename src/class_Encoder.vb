@@ -562,7 +562,7 @@ Public Class class_Encoder
                 subSupport_LogDebugInfo("[INFO] " & strAction & ": Audio And Video Streams Detected", False)
                 'SETUP PROFILE CONTENT TYPE
                 'Content Video Common (17)
-                _wmeProfile.ContentType = 17
+                _wmeProfile.ContentType = WMENC_CONTENT_ONE_AUDIO_ONE_VIDEO
                 'SET AUDIO AND VIDEO BITRATE MODE
                 _wmeProfile.VBRMode(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_AUDIO, 0) = _wmeProfileAudioBitRateMode
                 _wmeProfile.VBRMode(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_VIDEO, 0) = _wmeProfileVideoBitRateMode
@@ -570,14 +570,14 @@ Public Class class_Encoder
                 subSupport_LogDebugInfo("[INFO] " & strAction & ": Audio Stream Only Detected", False)
                 'SETUP PROFILE CONTENT TYPE
                 'Content Audio (1)
-                _wmeProfile.ContentType = 1
+                _wmeProfile.ContentType = WMENC_CONTENT_ONE_AUDIO
                 'SET AUDIO BITRATE MODE
                 _wmeProfile.VBRMode(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_AUDIO, 0) = _wmeProfileAudioBitRateMode
             ElseIf _intProfileVideoStreamCount > 0 Then
                 subSupport_LogDebugInfo("[INFO] " & strAction & ": Video Stream Only Detected", False)
                 'SETUP PROFILE CONTENT TYPE
                 'Content VideoSource Only (16)
-                _wmeProfile.ContentType = 16
+                _wmeProfile.ContentType = WMENC_CONTENT_ONE_VIDEO
                 'SET VIDEO BITRATE MODE
                 _wmeProfile.VBRMode(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_VIDEO, 0) = _wmeProfileVideoBitRateMode
             Else
@@ -809,13 +809,13 @@ Public Class class_Encoder
         Dim _wmeVideoSource As WMEncoderLib.IWMEncVideoSource2 = Nothing
         Try
             Select Case _intProfileContentType
-                Case 1
+                Case WMENC_CONTENT_ONE_AUDIO
                     _wmeAudioSource = _wmeGroup.AddSource(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_AUDIO)
                     _wmeAudioSource.SetInput(_strProfileAudioStreamSource, "", "")
-                Case 16
+                Case WMENC_CONTENT_ONE_VIDEO
                     _wmeVideoSource = _wmeGroup.AddSource(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_VIDEO)
                     _wmeVideoSource.SetInput(_strProfileVideoStreamSource, "", "")
-                Case 17
+                Case WMENC_CONTENT_ONE_AUDIO_ONE_VIDEO
                     _wmeAudioSource = _wmeGroup.AddSource(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_AUDIO)
                     _wmeAudioSource.SetInput(_strProfileAudioStreamSource, "", "")
                     _wmeVideoSource = _wmeGroup.AddSource(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_VIDEO)
@@ -893,7 +893,7 @@ Public Class class_Encoder
             Select Case _intProfileContentType
                 ' Margins are applied only for video content and only when cropping is enabled.
                 ' Otherwise the crop values are ignored.
-                Case 16, 17
+                Case WMENC_CONTENT_ONE_VIDEO, WMENC_CONTENT_ONE_AUDIO_ONE_VIDEO
                     If _boolProfileVideoCropping Then '' We Have Cropping To Do
                         _wmeVideoSource.CroppingBottomMargin = _intProfileVideoCropBottom
                         _wmeVideoSource.CroppingTopMargin = _intProfileVideoCropTop
@@ -936,7 +936,7 @@ Public Class class_Encoder
         subSupport_LogDebugInfo("[INFO] " & strActionString & ": Action Called", False)
         Try
             Select Case _intProfileContentType
-                Case 1
+                Case WMENC_CONTENT_ONE_AUDIO
                     ' The two-pass flag also controls audio-only content, despite its name.
                     If Not _boolProfileVideoTwoPass Then
                         _wmeAudioSource.PreProcessPass = 0
@@ -945,7 +945,7 @@ Public Class class_Encoder
                         _wmeAudioSource.PreProcessPass = 1
                         _intPassNumber = 1
                     End If
-                Case 16
+                Case WMENC_CONTENT_ONE_VIDEO
                     If Not _boolProfileVideoTwoPass Then
                         _wmeVideoSource.PreProcessPass = 0
                         _intPassNumber = 0
@@ -953,7 +953,7 @@ Public Class class_Encoder
                         _wmeVideoSource.PreProcessPass = 1
                         _intPassNumber = 1
                     End If
-                Case 17
+                Case WMENC_CONTENT_ONE_AUDIO_ONE_VIDEO
                     If Not _boolProfileVideoTwoPass Then
                         _wmeAudioSource.PreProcessPass = 0
                         _wmeVideoSource.PreProcessPass = 0
