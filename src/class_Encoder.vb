@@ -237,21 +237,17 @@ Public Class class_Encoder
         Get
             Return _intProfileVideoHeight
         End Get
-        Set(ByVal _intVideoHeightIn As Integer)
-            _intProfileVideoHeight = _intVideoHeightIn
+        Set(ByVal _intVideoHeight As Integer)
+            _intProfileVideoHeight = _intVideoHeight
         End Set
     End Property
 
-    ''' <summary>
-    ''' The property has no type, so the setter accepts any value CInt can convert, such as "640".
-    ''' Non-numeric input throws InvalidCastException.
-    ''' </summary>
-    Public Property ProfileVideoWidth()
+    Public Property ProfileVideoWidth() As Integer
         Get
             Return _intProfileVideoWidth
         End Get
-        Set(ByVal _intVideoWidthIn)
-            _intProfileVideoWidth = CInt(_intVideoWidthIn)
+        Set(ByVal _intVideoWidth As Integer)
+            _intProfileVideoWidth = _intVideoWidth
         End Set
     End Property
 
@@ -372,16 +368,12 @@ Public Class class_Encoder
         End Set
     End Property
 
-    ''' <summary>
-    ''' The property has no type, so the setter accepts any value CInt can convert. Non-numeric
-    ''' input throws InvalidCastException.
-    ''' </summary>
-    Public Property ProfileVideoCropLeft()
+    Public Property ProfileVideoCropLeft() As Integer
         Get
             Return _intProfileVideoCropLeft
         End Get
-        Set(ByVal _intVideoCropLeftIn)
-            _intProfileVideoCropLeft = CInt(_intVideoCropLeftIn)
+        Set(ByVal _intVideoCropLeft As Integer)
+            _intProfileVideoCropLeft = _intVideoCropLeft
         End Set
     End Property
 
@@ -513,7 +505,7 @@ Public Class class_Encoder
     Public ReadOnly Property PercentComplete() As Integer
         Get
             ' Each read queries the encoder statistics again and overwrites the cached percentage.
-            Return CInt(GetPercentComplete)
+            Return GetPercentComplete()
         End Get
     End Property
     Public ReadOnly Property TimeRemaining() As Double
@@ -616,7 +608,7 @@ Public Class class_Encoder
 
                 _wmeAudience.VideoCodec(0) = _intVideoCodecIndex
                 _wmeAudience.Property(WMEncoderLib.WMENC_SOURCE_TYPE.WMENC_VIDEO, 0, "DeviceConformanceTarget") = ""
-                _wmeAudience.VideoKeyFrameDistance(0) = CDec(_intProfileVideoKeyframeDistance)
+                _wmeAudience.VideoKeyFrameDistance(0) = _intProfileVideoKeyframeDistance
                 _wmeAudience.VideoWidth(0) = _intProfileVideoWidth
                 _wmeAudience.VideoHeight(0) = _intProfileVideoHeight
                 _wmeAudience.VideoFPS(0) = _intProfileVideoFrameRate
@@ -660,7 +652,6 @@ Public Class class_Encoder
                 If Not _wmeProfileAudioBitRateMode = WMEncoderLib.WMENC_PROFILE_VBR_MODE.WMENC_PVM_UNCONSTRAINED Then
                     Dim _boolBitRateValid As Boolean = False
                     Dim _strCodecFormat As String = Nothing
-                    Dim _intCodecFormatIndex As Integer = Nothing
                     Dim _intBitRateArray As ArrayList = New ArrayList
                     Dim _intFormatBitRate As Integer
                     Dim _intFormatChannels As Integer
@@ -668,10 +659,10 @@ Public Class class_Encoder
                     Dim _intFormatResolution As Integer
 
                     For _intAudioFormatIndex As Integer = 0 To _wmeProfile.AudioFormatCount(_intAudioCodecIndex) - 1
-                        ' The return value is treated as the format's bitrate in bits per second.
+                        ' The return value is the format's bitrate in bits per second.
                         ' It is compared with the requested bitrate below and divided by 1000 for
                         ' the kbps error message.
-                        _intCodecFormatIndex = _wmeProfile.EnumAudioFormat(_intAudioCodecIndex, _intAudioFormatIndex, _
+                        _intFormatBitRate = _wmeProfile.EnumAudioFormat(_intAudioCodecIndex, _intAudioFormatIndex, _
                                                                            _strCodecFormat, _intFormatSamplingRate, _intFormatChannels, _intFormatResolution)
                         ' The channel count compared here is intInputAudioChannels, not
                         ' ProfileAudioChannels. Only formats matching that count and the exact
@@ -681,18 +672,18 @@ Public Class class_Encoder
                             ' alternatives when no bitrate matches. If no format matches the
                             ' channels and rate, the list stays empty and the message shows just
                             ' "kbps".
-                            If Not _intBitRateArray.Contains(_intCodecFormatIndex) Then
-                                _intBitRateArray.Add(_intCodecFormatIndex)
+                            If Not _intBitRateArray.Contains(_intFormatBitRate) Then
+                                _intBitRateArray.Add(_intFormatBitRate)
                             End If
                             ' A format is accepted when the requested bitrate is within 10% of it.
                             ' For example, a request of 100000 against a 96000 format gives a
                             ' ratio of about 1.04 and is accepted; against 80000 it gives 1.25 and
                             ' is rejected. On a match, the requested bitrate and resolution are
                             ' replaced by the format's exact values.
-                            If _intProfileAudioBitRate / _intCodecFormatIndex < 1.1 And _intProfileAudioBitRate / _intCodecFormatIndex > 0.9 Then
+                            If _intProfileAudioBitRate / _intFormatBitRate < 1.1 And _intProfileAudioBitRate / _intFormatBitRate > 0.9 Then
                                 _boolBitRateValid = True
                                 _intProfileAudioResolution = _intFormatResolution
-                                _intProfileAudioBitRate = _intCodecFormatIndex
+                                _intProfileAudioBitRate = _intFormatBitRate
                             End If
                         End If
                         ' The search stops at the first acceptable format, so an earlier entry
@@ -1114,7 +1105,7 @@ Public Class class_Encoder
     End Sub
 
     'UI UPDATE METHODS
-    Private Function GetPercentComplete()
+    Private Function GetPercentComplete() As Integer
         Dim strActionString As String
         Dim _intCompletedDuration As Integer
 
@@ -1147,11 +1138,10 @@ Public Class class_Encoder
         ' 20% gives 6 s per percent and 600 s in total, so (600 - 120) / 60 = 8.0 minutes remain.
         If Not _intPercentComplete = 0 Then
             Dim _timTimeElapsed As TimeSpan = Now - _dtmTimeStart
-            Dim _sngSecondsPassed As Object = _timTimeElapsed.TotalSeconds
-            Dim _intSecondsPerPercent As Object = _sngSecondsPassed / _intPercentComplete
-            Dim _intSecondsPerHundredPercent As Object = _intSecondsPerPercent * 100
-            Dim _intMinutesRemaining As Object = Math.Round((((_intSecondsPerHundredPercent) - _sngSecondsPassed) / 60), 2)
-            Return _intMinutesRemaining
+            Dim _dblSecondsPassed As Double = _timTimeElapsed.TotalSeconds
+            Dim _dblSecondsPerPercent As Double = _dblSecondsPassed / _intPercentComplete
+            Dim _dblSecondsPerHundredPercent As Double = _dblSecondsPerPercent * 100
+            Return Math.Round(((_dblSecondsPerHundredPercent - _dblSecondsPassed) / 60), 2)
         Else
             Return 0.0
         End If
