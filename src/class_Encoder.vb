@@ -1198,8 +1198,8 @@ Public Class class_Encoder
                 _strEncoderState = "Encoding Finished"
                 form_Encode360.timerPercentComplete.Enabled = False
                 form_Encode360.progressBar.Visible = False
-                form_Encode360.Text = "Encode360"
-                form_Encode360.notifyIcon.Text = "Encode360"
+                form_Encode360.Text = strAppTitle
+                form_Encode360.notifyIcon.Text = strAppTitle
                 form_Encode360.subEncode_RegistryCleanup()
                 ' This is set on every stop, so the queue moves on after a failed or cancelled job
                 ' too.

@@ -12,7 +12,7 @@ Public Class form_DebugInfo
             'do nothing
         Else
             My.Computer.Clipboard.SetText(richTextBox_Logging.Text, System.Windows.Forms.TextDataFormat.Text)
-            MsgBox("The clipboard has been populated with the debug information", MsgBoxStyle.Information, "Encode360")
+            MsgBox("The clipboard has been populated with the debug information", MsgBoxStyle.Information, strAppTitle)
         End If
     End Sub
 

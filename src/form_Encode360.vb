@@ -496,7 +496,7 @@ Partial Public Class form_Encode360
 
         Select Case objEncoder.Status
             Case Is <> WMEncoderLib.WMENC_ENCODER_STATE.WMENC_ENCODER_STOPPED
-                Select Case MsgBox("Encoding is currently in progress. Are you sure you want to Exit?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "Encode360")
+                Select Case MsgBox("Encoding is currently in progress. Are you sure you want to Exit?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, strAppTitle)
                     Case MsgBoxResult.Ok
                         'Yes selected, kill off the thread and terminate
                         boolStopButtonPressed = True
@@ -553,8 +553,8 @@ Partial Public Class form_Encode360
         'Put the version number in the window caption, Determine the OS Platform, Load Defaults, Check if WM Encoder is installed
         '------------------------------------------------------------------------------
 
-        subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Version: " & "2.03", False)
-        label_AppVersion.Text = "2.03"
+        subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Version: " & strAppVersion, False)
+        label_AppVersion.Text = strAppVersion
 
         'Ensure the form does not disappear on small screen resolutions.
         Dim pntNewFormLocation As New Point
@@ -697,15 +697,15 @@ Partial Public Class form_Encode360
 
         'If we came up nothing, raise a messagebox with the relevant information to WMEncoder and present options for Ok/Cancel to the user.
         If strRegCheckResult = Nothing Then
-            Select Case MsgBox("Windows Media Encoder does not seem to be installed. This is a required component of Encode360." & vbCrLf & "Do you want to download it now?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "Encode360")
+            Select Case MsgBox("Windows Media Encoder does not seem to be installed. This is a required component of Encode360." & vbCrLf & "Do you want to download it now?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, strAppTitle)
                 Case MsgBoxResult.Ok
                     'If they have Ok'd the download, open that in their browser
-                    Process.Start("http://www.microsoft.com/downloads/info.aspx?na=90&p=&SrcDisplayLang=en&SrcCategoryId=&SrcFamilyId=5691ba02-e496-465a-bba9-b2f1182cdf24&u=http%3a%2f%2fdownload.microsoft.com%2fdownload%2f8%2f1%2ff%2f81f9402f-efdd-439d-b2a4-089563199d47%2fWMEncoder.exe")
+                    Process.Start(strWMEDownloadURL)
                     ' Choosing OK opens the download page and ends the process.
                     Environment.Exit(0)
                 Case MsgBoxResult.Cancel
                     'Let them know the application might not work.
-                    MsgBox("You may encounter problems with encoding!", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Encode360")
+                    MsgBox("You may encounter problems with encoding!", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, strAppTitle)
             End Select
         End If
 
@@ -727,14 +727,14 @@ Partial Public Class form_Encode360
         subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": FFDShow FileCheckResult: " & boolFileCheckResult.ToString, False)
 
         If boolFileCheckResult = False Then
-            Select Case MsgBox("FFDShow does not seem to be installed. This is a required component of Encode360." & vbCrLf & "Do you want to download it now?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "Encode360")
+            Select Case MsgBox("FFDShow does not seem to be installed. This is a required component of Encode360." & vbCrLf & "Do you want to download it now?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, strAppTitle)
                 Case MsgBoxResult.Ok
                     'If they have Ok'd the download, open that in their browser
-                    Process.Start("http://www.codecs.com/FFDShow_download.htm")
+                    Process.Start(strFFDShowDownloadURL)
                     Environment.Exit(0)
                 Case MsgBoxResult.Cancel
                     'Let them know the application might not work.
-                    MsgBox("You may encounter problems with encoding!", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Encode360")
+                    MsgBox("You may encounter problems with encoding!", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, strAppTitle)
             End Select
         End If
 
@@ -2273,10 +2273,10 @@ Partial Public Class form_Encode360
 
                 'Update the caption
                 strStatus = "Encoding... " & intPercentComplete & "% " & strTime
-                Me.Text = "Encode360: " & strStatus
+                Me.Text = strAppTitle & ": " & strStatus
                 ' NotifyIcon.Text throws for text longer than 63 characters. Such a failure lands
                 ' in the Catch below as a warning.
-                notifyIcon.Text = "Encode360: " & strStatus
+                notifyIcon.Text = strAppTitle & ": " & strStatus
                 subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Percent Complete: " & intPercentComplete.ToString & "%", False)
 
                 '------------------------------------------------------------------------------
@@ -2314,8 +2314,8 @@ Partial Public Class form_Encode360
                     subSupport_UpdateStatus(strStatus)
 
                     'Update the caption
-                    Me.Text = "Encode360: " & strStatus
-                    notifyIcon.Text = "Encode360: " & strStatus
+                    Me.Text = strAppTitle & ": " & strStatus
+                    notifyIcon.Text = strAppTitle & ": " & strStatus
 
                     subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Status: " & strStatusPercentComplete, False)
                 Else
@@ -2329,8 +2329,8 @@ Partial Public Class form_Encode360
                     subSupport_UpdateStatus(strStatus)
 
                     'Update the caption
-                    Me.Text = "Encode360: " & strStatus
-                    notifyIcon.Text = "Encode360: " & strStatus
+                    Me.Text = strAppTitle & ": " & strStatus
+                    notifyIcon.Text = strAppTitle & ": " & strStatus
                     subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Status: Unable to determine progress", False)
                 End If
             End If
