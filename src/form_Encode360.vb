@@ -25,7 +25,7 @@ Partial Public Class form_Encode360
 
         'Show the full list of files we support by default
         'Then ensure the user doesn't see the WMV file type
-        openFileDialog.Filter = funcSupport_BuildSupportedFormatsList().ToString.Replace(";*.WMV", Nothing)
+        openFileDialog.Filter = funcSupport_BuildSupportedFormatsList().Replace(";*.WMV", Nothing)
         Dim arrSelectedFiles() As String = Nothing
 
         If openFileDialog.ShowDialog(Me) = DialogResult.OK Then
@@ -624,14 +624,14 @@ Partial Public Class form_Encode360
                 ' taken as the extension.
                 If Not My.Computer.FileSystem.FileExists(foundDirectory & "\PreProcess.VBS") = False Or Not My.Computer.FileSystem.FileExists(foundDirectory & "\PostProcess.VBS") = False Then
                     'This directory is a potential file format
-                    Dim foundDirectoryName As Object = My.Computer.FileSystem.GetDirectoryInfo(foundDirectory).Name
+                    Dim foundDirectoryName As String = My.Computer.FileSystem.GetDirectoryInfo(foundDirectory).Name
                     Dim boolAlreadyExists As Boolean = False
                     ' The list persists between calls and grows with ReDim Preserve. This
                     ' case-insensitive check keeps a folder from being appended again each time
                     ' the filter is built. UBound throws if arrSupportedFormats is Nothing, and
                     ' the Catch only logs that.
                     For Each currentFileType As String In arrSupportedFormats
-                        If UCase(currentFileType) = UCase(CStr(foundDirectoryName)) Then
+                        If UCase(currentFileType) = UCase(foundDirectoryName) Then
                             'If one of the currentFileTypes matches the folder name, ignore the folder from the supported file types list.
                             boolAlreadyExists = True
                         End If
@@ -1161,8 +1161,8 @@ Partial Public Class form_Encode360
         ' always even. CInt rounds halves to even. A 690 px width at Half gives 345 * 0.5 = 172.5,
         ' which becomes 172 and then 344. A 1366 px width gives 341.5, which becomes 342 and then
         ' 684. A 1920x1080 source at Half ends up as 960x540.
-        intOutputVideoWidth = Convert.ToInt32(2 * Math.Round(CDec(intOutputKnockdownVideoWidth)))
-        intOutputVideoHeight = Convert.ToInt32(2 * Math.Round(CDec(intOutputKnockdownVideoHeight)))
+        intOutputVideoWidth = 2 * intOutputKnockdownVideoWidth
+        intOutputVideoHeight = 2 * intOutputKnockdownVideoHeight
 
         ' With scaling on, the trackbar fraction is still applied first, and the TV fit multiplies
         ' that result further.
@@ -1173,18 +1173,18 @@ Partial Public Class form_Encode360
             'This segment includes the Knockdown above, it just scales the resolution to fit the selected screen resolution.
             '------------------------------------------------------------------------------
 
-            Dim strTempArray As String()
+            Dim arrTVResolution As String()
             ' Entries may carry a label in brackets, such as "1280x720 (720p)", and everything
             ' from the bracket on is dropped before splitting on "x". Each entry must keep the
             ' form width, x, height, or the split yields too few parts and indexing fails.
             If comboBox_AutoScale.SelectedItem.ToString.Contains("(") Then
-                strTempArray = comboBox_AutoScale.SelectedItem.ToString.Trim.Substring(0, comboBox_AutoScale.SelectedItem.ToString.IndexOf("(")).Split("x")
+                arrTVResolution = comboBox_AutoScale.SelectedItem.ToString.Trim.Substring(0, comboBox_AutoScale.SelectedItem.ToString.IndexOf("(")).Split("x")
             Else
-                strTempArray = comboBox_AutoScale.SelectedItem.ToString.Trim.Split("x")
+                arrTVResolution = comboBox_AutoScale.SelectedItem.ToString.Trim.Split("x")
             End If
-            intTVWidth = strTempArray(0)
-            intTVHeight = strTempArray(1)
-            subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": TV Resolution: " & strTempArray(0) & "x" & strTempArray(1), False)
+            intTVWidth = arrTVResolution(0)
+            intTVHeight = arrTVResolution(1)
+            subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": TV Resolution: " & arrTVResolution(0) & "x" & arrTVResolution(1), False)
 
             ' The TV ratio is cut to its first six characters before the comparison, so 1280x720
             ' gives 1.7777 rather than 1.77777. A source reporting 1.778 therefore counts as wider
@@ -1277,7 +1277,7 @@ Partial Public Class form_Encode360
         'There are files which need adding to the listView.
         '------------------------------------------------------------------------------
 
-        Dim boolFileTypeIsNotSupported As Boolean
+        Dim boolFileTypeIsSupported As Boolean
         Dim strFileExtension As String
         Dim strCurrentFileTypeEvaluation As String
 
@@ -1289,19 +1289,17 @@ Partial Public Class form_Encode360
             strFileExtension = file.Substring(("." & file).LastIndexOf("."))
 
             'Set the initial filetype check variable to FALSE (unsupported until proven otherwise!)
-            boolFileTypeIsNotSupported = False
+            boolFileTypeIsSupported = False
 
             'If the file type we're working with is in our supported type array, toggle the boolean value to allow
             For Each strCurrentFileTypeEvaluation In arrSupportedFormats
-                ' The extension is compared without its dot and ignoring case.
-                ' boolFileTypeIsNotSupported is True when a match was found, and only then is the
-                ' file added. Paths already in the list are not checked, so the same file can be
-                ' queued twice.
-                If strCurrentFileTypeEvaluation.ToUpper = strFileExtension.ToUpper Then boolFileTypeIsNotSupported = True
+                ' The extension is compared without its dot and ignoring case. Paths already in the
+                ' list are not checked, so the same file can be queued twice.
+                If strCurrentFileTypeEvaluation.ToUpper = strFileExtension.ToUpper Then boolFileTypeIsSupported = True
             Next
 
             'File type is allowed and has been determined. Add to the list of files to encode.
-            If boolFileTypeIsNotSupported = True Then
+            If boolFileTypeIsSupported = True Then
                 listView.Items.Add(file)
                 subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Added: " & file, False)
             Else
@@ -1632,7 +1630,6 @@ Partial Public Class form_Encode360
             ' button, the close check and the progress timer, so those act on the current file's
             ' encoder.
             Dim currentItemInList As ListViewItem = listView.Items.Item(0)
-            Dim outputFilePathString As String = Nothing
 
             'Define Output variable
             Try
@@ -2070,7 +2067,6 @@ Partial Public Class form_Encode360
         'Check for the existence of a preprocessing script and call it
         '------------------------------------------------------------------------------
 
-        Dim boolNoPreScript As Boolean = False
         Dim strPreScriptPath As String = Nothing
 
         'Attempt to establish whether or not there is a preprocessing script file
