@@ -1,15 +1,15 @@
 Public Class form_Advanced
 
     Private Sub button_SaveSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles button_SaveSettings.Click
-        Dim currentProcedure As String = "Form Events/button_SaveSettings_Click"
-        subSupport_LogDebugInfo("[INFO] " & currentProcedure & ": Event Raised", False)
+        Dim strCurrentMethod As String = "Form Events/button_SaveSettings_Click"
+        subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Event Raised", False)
         subSupport_SaveFormDefaults()
         Me.Visible = False
     End Sub
 
     Private Sub comboBox_BitRateAuto_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles comboBox_BitRateAuto.SelectedIndexChanged
-        Dim currentProcedure As String = "Form Events/comboBox_BitRateAuto_SelectedIndexChanged"
-        subSupport_LogDebugInfo("[INFO] " & currentProcedure & ": Event Raised", False)
+        Dim strCurrentMethod As String = "Form Events/comboBox_BitRateAuto_SelectedIndexChanged"
+        subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Event Raised", False)
         'Select Case Auto Bitrate Combobox Item chosen, then take its value and assign it to the appropriate targets.
         Select Case comboBox_BitRateAuto.SelectedIndex
             ' A SelectedIndex of -1 matches no case, so nothing is changed.
@@ -53,9 +53,8 @@ Public Class form_Advanced
     ''' quality control disabled.
     ''' </summary>
     Private Sub comboBox_VideoMode_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles comboBox_VideoMode.EnabledChanged, comboBox_VideoMode.SelectedIndexChanged
-        Dim currentProcedure As String = "Form Events/comboBox_VideoMode_SelectedIndexChanged"
-        subSupport_LogDebugInfo("[INFO] " & currentProcedure & ": Event Raised", False)
-        Dim tempString As String = Nothing
+        Dim strCurrentMethod As String = "Form Events/comboBox_VideoMode_SelectedIndexChanged"
+        subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Event Raised", False)
         'First disable everything, then enable based on the selected setting 
         numericUpDown_QualityBasedVBRVideoQuality.Enabled = False
         comboBox_QualityBasedVBRAudioQuality.Enabled = False
@@ -90,8 +89,8 @@ Public Class form_Advanced
     End Sub
 
     Private Sub form_Advanced_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim currentProcedure As String = "Form Events/form_Advanced_FormClosing"
-        subSupport_LogDebugInfo("[INFO] " & currentProcedure & ": Event Raised", False)
+        Dim strCurrentMethod As String = "Form Events/form_Advanced_FormClosing"
+        subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Event Raised", False)
         ' Cancelling the close and hiding keeps this one form instance alive, so its control
         ' values survive until it is shown again. Only a user's close is cancelled, so an
         ' application exit or a system shutdown goes ahead.
@@ -104,8 +103,8 @@ Public Class form_Advanced
     ''' handler has disabled them.
     ''' </summary>
     Private Sub radioButton_BitRateAuto_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radioButton_BitRateAuto.EnabledChanged, radioButton_BitRateAuto.CheckedChanged
-        Dim currentProcedure As String = "Form Events/radioButton_BitRateAuto_CheckedChanged"
-        subSupport_LogDebugInfo("[INFO] " & currentProcedure & ": Event Raised", False)
+        Dim strCurrentMethod As String = "Form Events/radioButton_BitRateAuto_CheckedChanged"
+        subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Event Raised", False)
         If radioButton_BitRateAuto.Enabled = True And radioButton_BitRateAuto.Checked = True Then
             numericUpDown_VideoBitrate.Enabled = False
             comboBox_AudioBitrate.Enabled = False
@@ -115,8 +114,8 @@ Public Class form_Advanced
     End Sub
 
     Private Sub radioButton_BitRateCustom_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radioButton_BitRateCustom.EnabledChanged, radioButton_BitRateCustom.CheckedChanged
-        Dim currentProcedure As String = "Form Events/radioButton_BitRateCustom_CheckedChanged"
-        subSupport_LogDebugInfo("[INFO] " & currentProcedure & ": Event Raised", False)
+        Dim strCurrentMethod As String = "Form Events/radioButton_BitRateCustom_CheckedChanged"
+        subSupport_LogDebugInfo("[INFO] " & strCurrentMethod & ": Event Raised", False)
         If radioButton_BitRateCustom.Enabled = True And radioButton_BitRateCustom.Checked = True Then
             numericUpDown_VideoBitrate.Enabled = True
             ' Forced quality audio leaves the fixed audio bitrate off.

@@ -286,7 +286,7 @@ Module module_Globals
 #Region "Transcode Progress Indicator"
 
     'Total input files
-    Public strInputFileIndex As Integer = 0
+    Public intInputFileIndex As Integer = 0
 
     'Used as a flag to test when individual transcodes begin and end
     Public strInputFileName As String = Nothing
